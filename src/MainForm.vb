@@ -102,6 +102,7 @@ Public Class MainForm
                     ' 0.
                     If UBound(strTmp) >= 3 Then
                         '画面の座標と大きさを設定
+                        Me.StartPosition = FormStartPosition.Manual
                         Me.Location = New Point(ChangeToInteger(strTmp(0)), ChangeToInteger(strTmp(1)))
                         Me.Size = New Size(ChangeToInteger(strTmp(2)), ChangeToInteger(strTmp(3)))
                     End If
@@ -263,7 +264,7 @@ Public Class MainForm
 
             End With
             '列幅が記録されていた場合は再現する
-            Dim strFile() As String = Split(vstr, "\")
+            Dim strFile() As String = Split(vstr, IO.Path.DirectorySeparatorChar)
 
             With My.Computer.FileSystem
                 ' Column widths are keyed by file name only, so files with the same name in
@@ -376,7 +377,7 @@ Public Class MainForm
             writer.Dispose()
 
             '列幅の保存
-            Dim strTmpFile() As String = Split(vStr, "\")
+            Dim strTmpFile() As String = Split(vStr, IO.Path.DirectorySeparatorChar)
 
             With My.Computer.FileSystem
                 If Not .DirectoryExists(GetStartupPath() + C_FOLDER_COLWIDTH) Then
