@@ -82,13 +82,15 @@ Public NotInheritable Class MainFormTests
     End Sub
 
     <Fact>
-    Public Sub Load_OfAMissingFileSaysSo()
+    Public Sub LoadOfAMissingFileAndSaveOfAnEmptyGrid_SaySo()
         Dim f As MainForm = Started(Nothing)
         Using answer As New DialogAnswerer()
             f.BtnLoad.PerformClick()
+            Assert.Equal(0, f.DgvList.ColumnCount)
+            f.BtnSave.PerformClick()
             Assert.Contains("指定されたファイルはありません", answer.Messages)
+            Assert.Contains("保存する内容がありません", answer.Messages)
         End Using
-        Assert.Equal(0, f.DgvList.ColumnCount)
     End Sub
 
     <Fact>
@@ -126,15 +128,6 @@ Public NotInheritable Class MainFormTests
         f.TxtFile.Text = target
         f.BtnLoad.PerformClick()
         Assert.Equal(123, f.DgvList.Columns(0).Width)
-    End Sub
-
-    <Fact>
-    Public Sub Save_OfAnEmptyGridSaysSo()
-        Dim f As MainForm = Started(Nothing)
-        Using answer As New DialogAnswerer()
-            f.BtnSave.PerformClick()
-            Assert.Contains("保存する内容がありません", answer.Messages)
-        End Using
     End Sub
 
     <Fact>
