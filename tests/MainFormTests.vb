@@ -9,8 +9,8 @@ Public NotInheritable Class MainFormTests
     Private ReadOnly Forms As New List(Of MainForm)
 
     Public Sub New()
-        IO.Directory.CreateDirectory(Work)
         Dispose()
+        IO.Directory.CreateDirectory(Work)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -18,7 +18,9 @@ Public NotInheritable Class MainFormTests
             f.Dispose()
         Next
         IO.File.Delete(SettingFile)
-        If IO.Directory.Exists(WidthFolder) Then IO.Directory.Delete(WidthFolder, True)
+        For Each folder In {WidthFolder, Work}
+            If IO.Directory.Exists(folder) Then IO.Directory.Delete(folder, True)
+        Next
     End Sub
 
     Private Function Started(setting As String) As MainForm
