@@ -46,8 +46,7 @@ Public Class MainForm
             Me.Refresh()
             '保存する
             If Save_Csv(SfdSave.FileName, CmbEnc.Text) = True Then
-                ' Save_Csv returns False after any failure without showing a message, so only
-                ' success is reported.
+                ' Save_Csv shows the error itself and returns False after any failure.
                 MessageBox.Show("CSV保存が完了しました", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
         Catch ex As Exception
@@ -128,7 +127,9 @@ Public Class MainForm
                 If Not .DirectoryExists(GetStartupPath() + C_FOLDER_COLWIDTH) Then
                     .CreateDirectory(GetStartupPath() + C_FOLDER_COLWIDTH)
                 End If
-                .WriteAllText(GetStartupPath() + C_FILE_SETTING, Me.Left & "," & Me.Top & "," & Me.Width & "," & Me.Height, True)
+                ' A minimized window's own place is off screen, so its normal place is kept.
+                Dim rctBounds As Rectangle = If(Me.WindowState = FormWindowState.Minimized, Me.RestoreBounds, Me.Bounds)
+                .WriteAllText(GetStartupPath() + C_FILE_SETTING, rctBounds.Left & "," & rctBounds.Top & "," & rctBounds.Width & "," & rctBounds.Height, True)
             End With
         Catch ex As Exception
         End Try
@@ -156,6 +157,7 @@ Public Class MainForm
     Private Function Load_Csv(ByVal vstr As String, _
                               ByVal vEnc As String) As Boolean
 
+        Dim reader As System.IO.StreamReader = Nothing
         Try
             Dim blnFirst As Boolean = False
             'ファイルが存在しない場合は処理を抜ける
@@ -171,7 +173,6 @@ Public Class MainForm
             TssText.Text = String.Empty
             Me.Cursor = Cursors.WaitCursor
 
-            Dim reader As System.IO.StreamReader
             Dim intCnt As Integer
             Dim i As Integer
             Dim intCnt2 As Integer
@@ -196,8 +197,7 @@ Public Class MainForm
                 reader = New IO.StreamReader(vstr, System.Text.Encoding.GetEncoding(vEnc))
                 'データグリッドビューのクリア
                 .SuspendLayout()
-                ' Scroll bars and layout stay off while rows are added and come back after the
-                ' loop.
+                ' Scroll bars and layout stay off while rows are added and come back in Finally.
                 .ScrollBars = ScrollBars.None
                 .Rows.Clear()
                 .Columns.Clear()
@@ -205,9 +205,9 @@ Public Class MainForm
                 Do While reader.Peek() <> -1
 
                     Dim strLine As String = reader.ReadLine()
-                    ' This is a plain split on every comma, so a quoted field that contains a
-                    ' comma spreads over several cells.
-                    Dim strTmp() As String = Split(strLine, ",")
+                    ' Fields start at the line's start or after a comma; a comma inside double
+                    ' quotes stays in its field.
+                    Dim strTmp() As String = RegularExpressions.Regex.Matches(strLine, "(?<=^|,)(?:[^,""]|""[^""]*""|"")*").Cast(Of RegularExpressions.Match)().Select(Function(m) m.Value).ToArray()
 
                     '最初の行の場合
                     If Not blnFirst Then
@@ -257,8 +257,6 @@ Public Class MainForm
                 '後始末
                 reader.Close()
                 reader.Dispose()
-                .ScrollBars = ScrollBars.Both
-                .ResumeLayout(True)
 
                 TssText.Text = Format(.RowCount - 1, "#,##0") + "件読み込みました"
 
@@ -280,8 +278,9 @@ Public Class MainForm
                     reader.Dispose()
                     Dim strTmp2() As String = Split(strTmp, ",")
                     ' The saved line ends with a comma, so the last split element is empty and is
-                    ' skipped. For example, "100,80," splits into "100", "80" and "".
-                    For i = LBound(strTmp2) To UBound(strTmp2) - 1
+                    ' skipped, as are widths past the grid's columns. For example, "100,80," splits
+                    ' into "100", "80" and "".
+                    For i = LBound(strTmp2) To Math.Min(UBound(strTmp2) - 1, DgvList.ColumnCount - 1)
                         DgvList.Columns(i).Width = ChangeToInteger(strTmp2(i))
                     Next i
                 End If
@@ -291,6 +290,9 @@ Public Class MainForm
         Catch ex As Exception
             MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
+            If reader IsNot Nothing Then reader.Dispose()
+            DgvList.ScrollBars = ScrollBars.Both
+            DgvList.ResumeLayout(True)
             '各項目を使用可能にする
             BtnLoad.Enabled = True
             PnlMain.Enabled = True
@@ -338,7 +340,7 @@ Public Class MainForm
         Dim blnRtn As Boolean = False
         Dim i As Integer
         Dim j As Integer
-        Dim writer As System.IO.StreamWriter
+        Dim writer As System.IO.StreamWriter = Nothing
 
         Try
             Me.Cursor = Cursors.WaitCursor
@@ -359,8 +361,8 @@ Public Class MainForm
                 For i = 0 To .RowCount - 2
                     Dim strTmp As String = String.Empty
                     For j = 0 To .ColumnCount - 1
-                        ' Every cell is wrapped in quotes. For example, cells a and b give
-                        ' "a","b", with the trailing comma trimmed below.
+                        ' Every cell is wrapped in quotes, a quote inside doubled. For example, cells
+                        ' a and b give "a","b", with the trailing comma trimmed below.
                         strTmp = strTmp + ChangeAddString(ChangeNull2NC(.Item(j, i).Value)) + ","
                     Next
                     '改行以外が入力されていた場合は
@@ -400,7 +402,9 @@ Public Class MainForm
             blnRtn = True
             Exit Try
         Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
+            If writer IsNot Nothing Then writer.Dispose()
             Me.Cursor = Cursors.Default
         End Try
         Return blnRtn
@@ -411,7 +415,7 @@ Public Class MainForm
     Private Function ChangeAddString(ByVal vstr As Object) As String
         Dim strRtn As String = """"
         Try
-            strRtn = """" + ChangeNull2NC(vstr) + """"
+            strRtn = """" + Replace(ChangeNull2NC(vstr), """", """""") + """"
         Catch ex As Exception
         End Try
         Return strRtn

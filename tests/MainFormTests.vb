@@ -74,12 +74,13 @@ Public NotInheritable Class MainFormTests
 
     <Fact>
     Public Sub Load_ReadsTheChosenEncodingIntoColumnsFromTheFirstLine()
-        Dim f As MainForm = Loaded("EUC-JP", """a"",""b"",""c""", "日本,x", "1,2""3"",4,5")
+        Dim f As MainForm = Loaded("EUC-JP", """a"",""b"",""c""", "日本,x", "1,2""3"",4,5", """d,e"",f")
         Assert.Equal({"Col1", "Col2", "Col3"}, f.DgvList.Columns.Cast(Of DataGridViewColumn)().Select(Function(c) c.HeaderText))
         Assert.Equal({"a", "b", "c"}, Row(f, 0))
         Assert.Equal({"日本", "x", Nothing}, Row(f, 1))
         Assert.Equal({"1", "23", "4"}, Row(f, 2))
-        Assert.Equal("3件読み込みました", f.TssText.Text)
+        Assert.Equal({"d,e", "f", Nothing}, Row(f, 3))
+        Assert.Equal("4件読み込みました", f.TssText.Text)
         Assert.False(f.TsProgress.Visible)
     End Sub
 
@@ -130,6 +131,12 @@ Public NotInheritable Class MainFormTests
         f.TxtFile.Text = target
         f.BtnLoad.PerformClick()
         Assert.Equal(123, f.DgvList.Columns(0).Width)
+        'A folder that takes no new file: the failure is shown, not success.
+        Using answer As New DialogAnswerer("/proc/out.csv")
+            f.BtnSave.PerformClick()
+            Assert.NotEmpty(answer.Messages)
+            Assert.DoesNotContain("CSV保存が完了しました", answer.Messages)
+        End Using
     End Sub
 
     <Fact>
