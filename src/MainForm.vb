@@ -85,7 +85,7 @@ Public Class MainForm
     '----------------------------------------
     '起動時
     '----------------------------------------
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             ' Index 0 makes Shift-Jis the default and keeps CmbEnc.Text from being empty.
             CmbEnc.SelectedIndex = 0
